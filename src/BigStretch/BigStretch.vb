@@ -2,7 +2,7 @@ Imports System.IO
 
 Namespace BigStretch
 Public Class BigStretch
-    Friend settings As clsSettings
+    Private settings As clsSettings
     Friend tips As clsStretchTips
     Private audio As Audio
     Private memory As New clsMemory
