@@ -112,7 +112,8 @@ long BASS_SampleGetChannel(long handle, int onlynew)
     int count = 0;
     for (int i = 0; i < SLOTS; i++)
         if (slots[i].used && slots[i].sample == handle) {
-            if (!onlynew && (position(&slots[i]), !slots[i].playing)) return i + 1;
+            position(&slots[i]);
+            if (!onlynew && !slots[i].playing) return i + 1;
             count++;
         }
     return count < s->max ? add(s->file, s->length, (int)handle, 0) : 0;
@@ -158,20 +159,16 @@ int BASS_StreamFree(long handle)
     return 1;
 }
 
-/* Stops every channel of a sample. */
-int BASS_SampleStop(long handle)
-{
-    if (!get(handle)) return 0;
-    for (int i = 0; i < SLOTS; i++)
-        if (slots[i].used && slots[i].sample == handle) stop(&slots[i]);
-    return 1;
-}
-
+/* Frees a sample and stops and frees its channels. */
 int BASS_SampleFree(long handle)
 {
-    if (!BASS_SampleStop(handle)) return 0;
+    slot *s = get(handle);
+    if (!s || s->sample) return 0;
     for (int i = 0; i < SLOTS; i++)
-        if (slots[i].sample == handle) slots[i].used = 0;
-    slots[handle - 1].used = 0;
+        if (slots[i].used && slots[i].sample == handle) {
+            stop(&slots[i]);
+            slots[i].used = 0;
+        }
+    s->used = 0;
     return 1;
 }

@@ -72,8 +72,9 @@ Public Class BigStretch
             ' The timer waits while the dialog is open, so no second reminder stacks up.
             tmrMinute.Stop()
             Dim musicDir As String = Path.Combine(home, "Music")
-            If Directory.Exists(musicDir) AndAlso Directory.GetFiles(musicDir, "*.mp3").Length > 0 Then
-                audio.PlaySound(Directory.GetFiles(musicDir, "*.mp3")(0))
+            If Directory.Exists(musicDir) Then
+                Dim songs As String() = Directory.GetFiles(musicDir, "*.mp3")
+                If songs.Length > 0 Then audio.PlaySound(songs(0))
             End If
             MessageBox.Show(ReminderText(), "BigStretch", MessageBoxButtons.OK, MessageBoxIcon.Information)
             audio.StopMusic()
