@@ -85,7 +85,7 @@ namespace BigStretch
 
             // Device -1 picks the default output at 44100 Hz; the result is not checked, so a
             // failed init only shows up as silent playback.
-            BASS_Init(-1, 44100, BASS_DEVICE_DEFAULT, IntPtr.Zero, 0);
+            BASS_Init(-1, 44100, 0, IntPtr.Zero, 0);
 
             string strSoundPath = String.Format(@"{0}\{1}\{2}", Application.StartupPath, SOUNDDIR, "Gameover.wav");
             // Each sample allows up to 5 simultaneous playbacks; a missing file stores a zero

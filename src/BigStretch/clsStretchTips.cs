@@ -17,8 +17,7 @@ namespace BigStretch {
 			
 			m_tips = new ArrayList();
 			m_loadsuccess = true;
-			// The reader is built before the file check and is never closed, so the file handle
-			// stays open.
+			// The reader is built before the file check and closed once the file is read.
 			XmlTextReader objXMLReader = new XmlTextReader(xmlplace);
 			objXMLReader.XmlResolver = null;
 
@@ -32,6 +31,7 @@ namespace BigStretch {
 						m_tips.Add(objXMLReader.Value);
 					}
 				}
+				objXMLReader.Close();
 
 				if (m_tips.Count <= 0) {
 					// Set the loadsuccess value to false since we could not successfully read the file.

@@ -13,12 +13,12 @@ Module modLoader
 
         Dim bGrabbedMutex As Boolean
         MyMutex = New Mutex(True, "bigstretchbigstretch", bGrabbedMutex)
-        ' Another copy owns the mutex. Of all processes with this name, the one with the earliest
-        ' start time (the older copy) is killed.
+        ' Another copy owns the mutex. Of all processes with this name in this session, the one with
+        ' the earliest start time (the older copy) is killed.
         If Not bGrabbedMutex Then
             'we didnt get the mutex. Check if this app is already running. If it
             'is find it and kill it
-            Dim myOtherApps As Process() = Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)
+            Dim myOtherApps As Process() = Array.FindAll(Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName), Function(p) p.SessionId = Process.GetCurrentProcess.SessionId)
             If myOtherApps.Length > 1 Then
                 Dim myOtherApp As Process = myOtherApps(0)
                 For Each myOtherAppFromArray As Process In myOtherApps
