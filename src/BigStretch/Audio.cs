@@ -15,10 +15,10 @@ namespace BigStretch
         /// and frees the stream.
         /// </summary>
         private bool booAbortMusic;
-        private System.Threading.Thread t;
+        private System.Threading.Thread musicThread;
         #region Windows32 API
 
-        private const uint BASS_POS_BYTE = 0;
+        private const int BASS_POS_BYTE = 0;
         private const uint BASS_DEVICE_DEFAULT = 2;
 
         [DllImportAttribute(@"bass.dll", EntryPoint = @"BASS_Init", CallingConvention = CallingConvention.StdCall, CharSet = CharSet.Ansi, ExactSpelling = true, SetLastError = true)]
@@ -117,12 +117,12 @@ namespace BigStretch
 
             soundPath = path;
             booAbortMusic = false;
-            // Each call starts a new thread and overwrites t, so a thread still playing is no
+            // Each call starts a new thread and overwrites musicThread, so a thread still playing is no
             // longer reached by StopMusic's Join.
-            t = new System.Threading.Thread(soundThread);
-            t.Name = "BackgroundMusic";
-            t.IsBackground = true;
-            t.Start();
+            musicThread = new System.Threading.Thread(soundThread);
+            musicThread.Name = "BackgroundMusic";
+            musicThread.IsBackground = true;
+            musicThread.Start();
         }
 
         /// <summary>
@@ -132,11 +132,11 @@ namespace BigStretch
         public void StopMusic()
         {
             booAbortMusic = true;
-            if (t != null && t.IsAlive)
+            if (musicThread != null && musicThread.IsAlive)
             {
                 // Waits at most one second; the thread only sees the flag after its current sleep,
                 // so it may still be alive when this returns.
-                t.Join(1000);
+                musicThread.Join(1000);
             }
         }
 
@@ -169,16 +169,13 @@ namespace BigStretch
         #region Threads/Tasks
         private void soundThread()
         {
-            string strMusicDir = String.Format(@"{0}\{1}\", Application.StartupPath, MUSICDIR);
-            System.Collections.Generic.List<string> lstSoundPath = new System.Collections.Generic.List<string>();
-
             // Flags 0 give a plain decoded-to-output stream; a missing or unreadable file yields a
             // zero handle.
             IntPtr handle = BASS_StreamCreateFile(false, ref soundPath, 0, 0, 0, 0, 0);
 
-            // Length and position are both in bytes (mode 0), not milliseconds, and are truncated
+            // Length and position are both in bytes (BASS_POS_BYTE), not milliseconds, and are truncated
             // to int.
-            long totalmstime = BASS_ChannelGetLength(handle, 0);
+            long totalbytes = BASS_ChannelGetLength(handle, BASS_POS_BYTE);
 
             if (handle != IntPtr.Zero)
             {
@@ -189,7 +186,7 @@ namespace BigStretch
 
                 // The loop ends when the position reaches the full length or when aborted; the one
                 // second sleep sets the stop latency.
-                while (BASS_ChannelGetPosition(handle, 0) != totalmstime && !booAbortMusic)
+                while (BASS_ChannelGetPosition(handle, BASS_POS_BYTE) != totalbytes && !booAbortMusic)
                 {
                     System.Threading.Thread.Sleep(1000);
                     // Set only after the first sleep, so Playing() reports false for up to one
