@@ -2,7 +2,6 @@ using System;
 using System.Collections;
 using System.IO;
 using System.Xml;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace BigStretch {
 	public class clsStretchTips {
@@ -13,7 +12,7 @@ namespace BigStretch {
 		public clsStretchTips(string xmlplace)
 		{
 			// Seeded from the clock so each run gives a different order of tips.
-			objRandom = new Random((int) (DateTime.Now.Ticks % 2147483647));
+			objRandom = new Random((int) (DateTime.Now.Ticks % int.MaxValue));
 			
 			m_tips = new ArrayList();
 			m_loadsuccess = true;
@@ -21,11 +20,11 @@ namespace BigStretch {
 			XmlTextReader objXMLReader = new XmlTextReader(xmlplace);
 			objXMLReader.XmlResolver = null;
 
-			if ((File.Exists(xmlplace))) {
+			if (File.Exists(xmlplace)) {
 				// Start by assuming that parsing of the file will be a success.
 				while (objXMLReader.Read()) {
 					// Every text node becomes a tip, whatever element it sits in.
-					if (objXMLReader.NodeType == System.Xml.XmlNodeType.Text) {
+					if (objXMLReader.NodeType == XmlNodeType.Text) {
 						// We don't have an internal list built for this yet.
 						// let's get that ready here.
 						m_tips.Add(objXMLReader.Value);
@@ -46,7 +45,7 @@ namespace BigStretch {
 		public string RandomTip() {
 			// Next's upper bound is exclusive, so the index ranges from 0 to Count-1; with no tips
 			// loaded this throws.
-			return Conversions.ToString(m_tips[GetRandomNumber(0, m_tips.Count)]);
+			return (string) m_tips[GetRandomNumber(0, m_tips.Count)];
 		}
 		// Provide a method by which the user can check to see if the loading of the XML datafile succeeded.
 		public object LoadedOK {
