@@ -19,7 +19,6 @@ Public Class clsSettings
     ''' </summary>
     Public Sub New(ByVal xmlplace As String)
         m_file_location = xmlplace
-        Dim iCount As Int16 = 0
         If File.Exists(xmlplace) Then
             Dim xmlsettings As New XmlTextReader(xmlplace)
             xmlsettings.DtdProcessing = DtdProcessing.Prohibit
